@@ -4,12 +4,12 @@ Imports MigrVDB.QUAVAREL.VV.DB
 ''' The table classes, the key table and DomainTable through Mono's SqlClient and the stand-in.
 ''' </summary>
 Public Class DataAccessTests
-    Implements IClassFixture(Of SqlServerStandIn)
+    Implements IDisposable
 
-    Private ReadOnly db As SqlServerStandIn
+    Private ReadOnly db As New SqlServerStandIn
 
-    Public Sub New(ByVal db As SqlServerStandIn)
-        Me.db = db
+    Public Sub Dispose() Implements IDisposable.Dispose
+        db.Dispose()
     End Sub
 
     <Fact>

@@ -4,12 +4,12 @@ Imports System.Reflection
 ''' The jobs that the form offers enabled: Datafile, Connection and Produkte, through Form1.
 ''' </summary>
 Public Class FormJobTests
-    Implements IClassFixture(Of SqlServerStandIn)
+    Implements IDisposable
 
-    Private ReadOnly db As SqlServerStandIn
+    Private ReadOnly db As New SqlServerStandIn
 
-    Public Sub New(ByVal db As SqlServerStandIn)
-        Me.db = db
+    Public Sub Dispose() Implements IDisposable.Dispose
+        db.Dispose()
     End Sub
 
     <Fact>

@@ -6,8 +6,8 @@ Imports System.Net.Sockets
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Starts the SQL Server stand-in on a free loopback port with a new database from ITSM.sql and
-''' points the program's connection string (globals.connstr, conn) at it.
+''' Starts the SQL Server stand-in on a free loopback port with a new database from ITSM.sql (one
+''' for each test) and points the program's connection string (globals.connstr, conn) at it.
 ''' </summary>
 Public Class SqlServerStandIn
     Implements IDisposable

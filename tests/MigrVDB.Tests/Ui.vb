@@ -74,6 +74,13 @@ Public Class Dialogs
     End Function
 
     ''' <summary>
+    ''' CREATE TABLE for an Access table whose columns are all text.
+    ''' </summary>
+    Public Shared Function Table(ByVal name As String, ParamArray columns As String()) As String
+        Return "CREATE TABLE " & name & " (" & String.Join(", ", columns.Select(Function(c) """" & c & """ varchar(255)")) & ");"
+    End Function
+
+    ''' <summary>
     ''' The connection-string file, its string quoted as the program's Input reads it.
     ''' </summary>
     Public Shared Function ConnectionFile(ByVal folder As String) As String
