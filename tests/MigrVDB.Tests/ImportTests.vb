@@ -82,19 +82,22 @@ Public Class ImportTests
             "('Avaloq', 'Core', 'Bank', 'IT&Projekte', 'Privatkunden', 'Board 1', 'Team A', 'Hans Muster', NULL, 'Eva', '4.1')," &
             "(NULL, 'Web', 'Bank', 'IT&Projekte', 'Privatkunden', 'Board 1', 'Team A', 'Hans Muster', NULL, NULL, NULL)," &
             "('Outlook', NULL, 'Office', 'Fachbereich', 'Privatkunden', 'Board 1', NULL, NULL, 'Max Meier', NULL, NULL)," &
+            "('Excel', NULL, 'Office', 'Fachbereich', 'Marktdialbereich', 'Board 1', NULL, NULL, NULL, NULL, NULL)," &
             "('EOF', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL), ('Nach EOF', NULL, 'X', NULL, NULL, NULL, NULL, NULL, NULL, NULL, NULL)", "Button2")
 
         Assert.Equal({"Fertig"}, messages)
         Dim apps = db.Query("SELECT Bezeichnung, ParentID, ApplikationTeamnr, ApplikationKategorieNr, Version FROM Applikation ORDER BY ApplikationNr")
-        Assert.Equal({"Avaloq", "Core", "Web", "Outlook"}, apps.Cast(Of DataRow)().Select(Function(r) r(0)))
+        Assert.Equal({"Avaloq", "Core", "Web", "Outlook", "Excel"}, apps.Cast(Of DataRow)().Select(Function(r) r(0)))
         Dim avaloq = Scalar("SELECT ApplikationNr FROM Applikation WHERE Bezeichnung = 'Avaloq'")
-        Assert.Equal({0, avaloq, avaloq, 0}, apps.Cast(Of DataRow)().Select(Function(r) r(1)))
-        Assert.Equal({900, 900, 900, -1}, apps.Cast(Of DataRow)().Select(Function(r) r(2)))
+        Assert.Equal({0, avaloq, avaloq, 0, 0}, apps.Cast(Of DataRow)().Select(Function(r) r(1)))
+        Assert.Equal({900, 900, 900, -1, -1}, apps.Cast(Of DataRow)().Select(Function(r) r(2)))
         Assert.Equal("4.1", apps(1)("Version"))
         Assert.Equal(Scalar("SELECT ApplikationKategorieNr FROM ApplikationKategorie WHERE Bezeichnung = 'Office'"), apps(3)(3))
         Assert.Equal(2, Scalar("SELECT count(*) FROM ApplikationKategorie"))
         Assert.Equal(2, Scalar("SELECT count(*) FROM GremiumGruppierung WHERE GremiumNr = 3"))
-        Assert.Equal(1, Scalar("SELECT count(*) FROM GremiumGruppierung WHERE GremiumNr = 4 AND Gruppierungsbegriff = 'Privatkunden'"))
+        ' A market area reading "dialbereich" from its sixth character is grouped under its Verantwortung.
+        Assert.Equal({"Privatkunden", "Fachbereich"}, db.Query("SELECT Gruppierungsbegriff FROM GremiumGruppierung WHERE GremiumNr = 4 " &
+            "ORDER BY GremiumGruppierungNr").Cast(Of DataRow)().Select(Function(r) r(0)))
         Assert.Equal(1, Scalar("SELECT count(*) FROM GremiumBereich WHERE GremiumGruppierungNr = 1 AND Bereich = 'Board 1'"))
         Assert.Equal(1, Scalar("SELECT count(*) FROM Person WHERE Vorname = 'Hans' AND Name = 'Muster'"))
         Assert.Equal(6, Scalar("SELECT count(*) FROM ApplikationKontakt"))
