@@ -25,7 +25,7 @@ Public Class clsDBInteractionBase
     Public Sub Dispose()
     End Sub
 
-    Protected ReadOnly Property Tablename() As String
+    Private ReadOnly Property Tablename() As String
         Get
             Return Me.GetType().Name.Substring(3)
         End Get
@@ -52,7 +52,7 @@ Public Class clsDBInteractionBase
     ''' Runs the statement with the given properties as parameters and returns what it selects.
     ''' Fill opens and closes a closed connection and leaves an open one open.
     ''' </summary>
-    Protected Function Execute(ByVal sql As String, ByVal parameters As IEnumerable(Of PropertyInfo)) As DataTable
+    Private Function Execute(ByVal sql As String, ByVal parameters As IEnumerable(Of PropertyInfo)) As DataTable
         Dim cmd As New SqlCommand(sql, cpMainConnectionProvider.scoDBConnection)
         For Each p As PropertyInfo In parameters
             Dim value As Object = p.GetValue(Me, Nothing)
@@ -73,21 +73,21 @@ Public Class clsDBInteractionBase
         Return dt
     End Function
 
-    Public Overridable Function Insert() As Boolean Implements ICommonDBAccess.Insert
+    Public Function Insert() As Boolean Implements ICommonDBAccess.Insert
         Dim cols = Columns()
         Execute("INSERT INTO " & Tablename & " (" & String.Join(", ", cols.ConvertAll(Function(p) Columnname(p))) & _
                 ") VALUES (" & String.Join(", ", cols.ConvertAll(Function(p) "@" & p.Name)) & ")", cols)
         Return True
     End Function
 
-    Public Overridable Function Update() As Boolean Implements ICommonDBAccess.Update
+    Public Function Update() As Boolean Implements ICommonDBAccess.Update
         Dim cols = Columns()
         Execute("UPDATE " & Tablename & " SET " & String.Join(", ", cols.ConvertAll(Function(p) Columnname(p) & "=@" & p.Name)) & _
                 " WHERE " & Columnname(cols(0)) & "=@" & cols(0).Name, cols)
         Return True
     End Function
 
-    Public Overridable Function Delete() As Boolean Implements ICommonDBAccess.Delete
+    Public Function Delete() As Boolean Implements ICommonDBAccess.Delete
         Dim key = Columns()(0)
         Execute("DELETE FROM " & Tablename & " WHERE " & Columnname(key) & "=@" & key.Name, {key})
         Return True
@@ -96,7 +96,7 @@ Public Class clsDBInteractionBase
     ''' <summary>
     ''' Reads the row of the key and sets every property from it, a DBNull column to Null.
     ''' </summary>
-    Public Overridable Function SelectOne() As DataTable Implements ICommonDBAccess.SelectOne
+    Public Function SelectOne() As DataTable Implements ICommonDBAccess.SelectOne
         Dim cols = Columns()
         Dim dt = Execute("SELECT * FROM " & Tablename & " WHERE " & Columnname(cols(0)) & "=@" & cols(0).Name, {cols(0)})
         If dt.Rows.Count > 0 Then
@@ -112,7 +112,7 @@ Public Class clsDBInteractionBase
         Return dt
     End Function
 
-    Public Overridable Function SelectAll() As DataTable Implements ICommonDBAccess.SelectAll
+    Public Function SelectAll() As DataTable Implements ICommonDBAccess.SelectAll
         Return Execute("SELECT * FROM " & Tablename, New PropertyInfo() {})
     End Function
 End Class
