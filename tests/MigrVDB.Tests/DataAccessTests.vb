@@ -71,4 +71,33 @@ Public Class DataAccessTests
         Assert.Equal(12, reloaded(0)("Applikationnr"))
         Assert.Equal("Applikation Migriert", reloaded(0)("Bemerkung"))
     End Sub
+    <Fact>
+    Public Sub DomainTable_bottom_table_loads_send_the_key_and_the_callers_Fokus_or_0()
+        db.Query("CREATE PROCEDURE pr_ApplikationKontakt_selectall_bottomtable @iErrorCode int, @Fokus int, @KeyValue varchar(255), @mitarbeiternr varchar(255) AS " &
+                 "SELECT ApplikationKontaktnr, @Fokus AS Fokus FROM ApplikationKontakt WHERE Applikationnr = @KeyValue AND (@Fokus = 0 OR KontakttypNr = @Fokus)")
+        db.Query("INSERT INTO ApplikationKontakt (ApplikationKontaktnr, Applikationnr, KontakttypNr) VALUES (1, 5, 2), (2, 5, 3), (3, 6, 3)")
+
+        Dim fokus = New DomainTable("ApplikationKontakt", 3, "5", 1).Tabledata.Tables("Domaintable").Rows
+        Assert.Equal(1, fokus.Count)
+        Assert.Equal(2, fokus(0)("ApplikationKontaktnr"))
+        Assert.Equal(3, fokus(0)("Fokus"))
+
+        Dim rollen = New DomainTable("ApplikationKontakt", "5", 1).Tabledata.Tables("Domaintable").Rows
+        Assert.Equal({1, 2}, rollen.Cast(Of DataRow)().Select(Function(r) CInt(r("ApplikationKontaktnr"))))
+        Assert.All(rollen.Cast(Of DataRow)(), Sub(r) Assert.Equal(0, r("Fokus")))
+    End Sub
+
+    <Fact>
+    Public Sub MdbClass_Update_writes_changed_added_and_deleted_rows_back_to_the_data_file()
+        Dim file = Dialogs.DataFile(db.Folder, "CREATE TABLE Produkte (Nr int PRIMARY KEY, Produkt varchar(255)); " &
+                                    "INSERT INTO Produkte VALUES (1, 'Word'); INSERT INTO Produkte VALUES (2, 'Excel');")
+        Dim result = New mdbConnectClass(file).SqlToTable("SELECT Nr, Produkt FROM Produkte", "Produkte")
+        result.DataTable.Rows(0)("Produkt") = "Winword"
+        result.DataTable.Rows(1).Delete()
+        result.DataTable.Rows.Add(3, "Visio")
+        result.Update()
+
+        Dim again = New mdbConnectClass(file).SqlToTable("SELECT Nr, Produkt FROM Produkte ORDER BY Nr", "Produkte").DataTable.Rows
+        Assert.Equal({"1 Winword", "3 Visio"}, again.Cast(Of DataRow)().Select(Function(r) r("Nr") & " " & r("Produkt")))
+    End Sub
 End Class
