@@ -70,21 +70,35 @@ Public Class DataAccessTests
         Assert.Equal(True, reloaded(0)("Migriert"))
         Assert.Equal(12, reloaded(0)("Applikationnr"))
         Assert.Equal("Applikation Migriert", reloaded(0)("Bemerkung"))
+
+        Using d As New Dialogs(Nothing)
+            Assert.Empty(New DomainTable("Land", 0, "").Tabledata.Tables)
+            Assert.Contains("Could not find stored procedure 'pr_Land_selectall'.", Assert.Single(d.Messages))
+        End Using
     End Sub
     <Fact>
-    Public Sub DomainTable_bottom_table_loads_send_the_key_and_the_callers_Fokus_or_0()
+    Public Sub DomainTable_bottom_table_loads_send_the_key_the_employee_and_the_callers_Fokus_or_0()
         db.Query("CREATE PROCEDURE pr_ApplikationKontakt_selectall_bottomtable @iErrorCode int, @Fokus int, @KeyValue varchar(255), @mitarbeiternr varchar(255) AS " &
-                 "SELECT ApplikationKontaktnr, @Fokus AS Fokus FROM ApplikationKontakt WHERE Applikationnr = @KeyValue AND (@Fokus = 0 OR KontakttypNr = @Fokus)")
+                 "SELECT ApplikationKontaktnr, @Fokus AS Fokus, @mitarbeiternr AS Mitarbeiternr FROM ApplikationKontakt WHERE Applikationnr = @KeyValue AND (@Fokus = 0 OR KontakttypNr = @Fokus)")
         db.Query("INSERT INTO ApplikationKontakt (ApplikationKontaktnr, Applikationnr, KontakttypNr) VALUES (1, 5, 2), (2, 5, 3), (3, 6, 3)")
 
-        Dim fokus = New DomainTable("ApplikationKontakt", 3, "5", 1).Tabledata.Tables("Domaintable").Rows
+        Dim fokus = New DomainTable("ApplikationKontakt", 3, "5", 7).Tabledata.Tables("Domaintable").Rows
         Assert.Equal(1, fokus.Count)
         Assert.Equal(2, fokus(0)("ApplikationKontaktnr"))
         Assert.Equal(3, fokus(0)("Fokus"))
+        Assert.Equal("7", fokus(0)("Mitarbeiternr"))
 
-        Dim rollen = New DomainTable("ApplikationKontakt", "5", 1).Tabledata.Tables("Domaintable").Rows
+        Dim rollen = New DomainTable("ApplikationKontakt", "5", 8).Tabledata.Tables("Domaintable").Rows
         Assert.Equal({1, 2}, rollen.Cast(Of DataRow)().Select(Function(r) CInt(r("ApplikationKontaktnr"))))
         Assert.All(rollen.Cast(Of DataRow)(), Sub(r) Assert.Equal(0, r("Fokus")))
+        Assert.All(rollen.Cast(Of DataRow)(), Sub(r) Assert.Equal("8", r("Mitarbeiternr")))
+
+        Using d As New Dialogs(Nothing)
+            Assert.Empty(New DomainTable("Land", 3, "5", 7).Tabledata.Tables)
+            Assert.Empty(New DomainTable("Land", "5", 8).Tabledata.Tables)
+            Assert.Equal(2, d.Messages.Count)
+            Assert.All(d.Messages, Sub(m) Assert.Contains("Could not find stored procedure 'pr_Land_selectall_bottomtable'.", m))
+        End Using
     End Sub
 
     <Fact>

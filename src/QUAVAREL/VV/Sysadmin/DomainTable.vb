@@ -131,7 +131,7 @@ Public Class DomainTable
         ' This variant always sends Fokus 0, whatever the caller passes.
         mycommand.Parameters(1).Value = 0
         mycommand.Parameters(2).Value = KeyValue
-        mycommand.Parameters(3).Value = 1
+        mycommand.Parameters(3).Value = mitarbeiternr
         mycommand.CommandType = CommandType.StoredProcedure
         mycommand.Connection = connection
         Try
@@ -147,7 +147,7 @@ Public Class DomainTable
             da.Fill(Tabledata, "Domaintable")
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             ' Close runs even after an error, so the next load can open the same connection again.
             connection.Close()
@@ -167,7 +167,7 @@ Public Class DomainTable
         mycommand.Parameters(0).Value = 0
         mycommand.Parameters(1).Value = Fokus
         mycommand.Parameters(2).Value = KeyValue
-        mycommand.Parameters(3).Value = 1
+        mycommand.Parameters(3).Value = mitarbeiternr
         mycommand.CommandType = CommandType.StoredProcedure
         mycommand.Connection = connection
         Try
@@ -178,7 +178,7 @@ Public Class DomainTable
             da.Fill(Tabledata, "Domaintable")
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             connection.Close()
             da.Dispose()
@@ -189,6 +189,7 @@ Public Class DomainTable
     Public Overridable Sub Load_Data()
         Tabledata.Tables.Clear()
         selectcommand.CommandText = Select_Proc
+        selectcommand.Parameters.Clear()
         selectcommand.Parameters.Add("@iErrorCode", SqlDbType.Int, 4)
         selectcommand.Parameters(0).Value = 0
 
@@ -203,7 +204,7 @@ Public Class DomainTable
             da.Fill(Tabledata, "Domaintable")
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             connection.Close()
             da.Dispose()
@@ -228,7 +229,7 @@ Public Class DomainTable
             da.SelectCommand = basecommand
             da.Fill(BaseData, "Basedata")
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         Finally
             connection.Close()
             da.Dispose()
@@ -329,9 +330,9 @@ Public Class DomainTable
     ''' </summary>
     Public Sub Save_Data()
         Load_BaseData()
-        Generate_Update_Statement()
-        Generate_Insert_Statement()
         Try
+            Generate_Update_Statement()
+            Generate_Insert_Statement()
 
             ' Rows go out by RowState: Added rows through Insert_Proc, Modified rows through
             ' Update_Proc. Only these two commands are set. Errors appear in a message box.
