@@ -71,8 +71,8 @@ Public Class Form1
         For Each dr In ds.Tables(0).Rows
             ' Partners are matched by exact NameZ1, so a name repeated in the source reuses the
             ' partner created for its first row.
-            vertragspartnernr = Check_Vertragspartner(dr("Vertragspartner"))
-            If vertragspartnernr = 0 Then vertragspartnernr = Add_Vertragspartner(dr("Vertragspartner"))
+            vertragspartnernr = Check_Vertragspartner(dr("Vertragspartner").ToString())
+            If vertragspartnernr = 0 Then vertragspartnernr = Add_Vertragspartner(dr("Vertragspartner").ToString())
             Insert_Vertragselement(vertragspartnernr)
         Next
     End Sub
@@ -911,8 +911,8 @@ Public Class Form1
 
     ''' <summary>
     ''' Imports only rows with Aktiv = 1, and each such row inserts a new person without looking for
-    ''' an existing one. An exception on a row is swallowed and the loop carries on with the next
-    ''' row.
+    ''' an existing one. An exception on a row is shown in a message box and the loop carries on with
+    ''' the next row.
     ''' </summary>
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Get_MA_Data()
@@ -954,8 +954,8 @@ Public Class Form1
 
 
                 End If
-            Catch
-
+            Catch ex As Exception
+                MsgBox("Import MA: " & dr("Name").ToString() & ": " & ex.Message)
             End Try
         Next
         MsgBox("Fertig")
@@ -973,9 +973,12 @@ Public Class Form1
         OpenFileDialog1.ShowDialog()
         If OpenFileDialog1.FileName <> "" Then
             FileOpen(1, OpenFileDialog1.FileName, OpenMode.Input)
-            Input(1, connstr)
-            Label1.Text = connstr
-            FileClose(1)
+            Try
+                Input(1, connstr)
+                Label1.Text = connstr
+            Finally
+                FileClose(1)
+            End Try
         End If
     End Sub
 
@@ -1132,8 +1135,8 @@ Public Class Form1
     ''' </summary>
     Private Sub Insert_Person(ByVal Name As String, ByVal email As String, ByVal tel As String, ByVal Rolle As Integer)
         Dim piperson As Integer = 0
-        piperson = Get_Kontakt1(Name, email, tel)
         If Trim(Name) = "" Then Exit Sub
+        piperson = Get_Kontakt1(Name, email, tel)
         If piperson = -1 Then Exit Sub
         Dim gp As New clsGremiumPerson
 
@@ -1397,9 +1400,12 @@ Public Class Form1
         OpenFileDialog1.ShowDialog()
         If OpenFileDialog1.FileName <> "" Then
             FileOpen(1, OpenFileDialog1.FileName, OpenMode.Input)
-            Input(1, connstr)
-            Label1.Text = connstr
-            FileClose(1)
+            Try
+                Input(1, connstr)
+                Label1.Text = connstr
+            Finally
+                FileClose(1)
+            End Try
             MigrCheck = New DomainTable("__Migr_ProdukteDB", 0, "")
         End If
 

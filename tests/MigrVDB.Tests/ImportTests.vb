@@ -50,14 +50,17 @@ Public Class ImportTests
             "Vertragsende_Jahr", "Kuendigungsfrist", "Kuendigungstermin", "Erinnerungsfunktion", "FRAGEN _Bemerkungen",
             "Erfassungsdatum_Aenderungsdatum", "Ansprechpersonen_QUAVAREL", "Status") &
             "INSERT INTO Vertragsdatenbank (Vertragspartner, Vertragsnummer, Konto, Vertragsdatum, Vertragsbeginn, Status) VALUES " &
-            "('Muster AG', 'V-1', '4711', '2009-02-12', 'ab Mitte 2009', 'inaktiv'), ('Muster AG', 'V-2', NULL, NULL, '2009-03-01', NULL)", "Button1")
+            "('Muster AG', 'V-1', '4711', '2009-02-12', 'ab Mitte 2009', 'inaktiv'), ('Muster AG', 'V-2', NULL, NULL, '2009-03-01', NULL), " &
+            "(NULL, 'V-3', NULL, NULL, NULL, NULL)", "Button1")
 
         Assert.Equal({"fertig"}, messages)
         Dim partner = db.Query("SELECT VertragspartnerNr FROM Vertragspartner WHERE NameZ1 = 'Muster AG'")
         Assert.Equal(1, partner.Count)
         Dim elements = db.Query("SELECT * FROM Vertragselement ORDER BY Nummer")
-        Assert.Equal(2, elements.Count)
-        Assert.All(elements.Cast(Of DataRow)(), Sub(r) Assert.Equal(partner(0)(0), r("VertragspartnerNr")))
+        Assert.Equal(3, elements.Count)
+        Assert.All(elements.Cast(Of DataRow)().Take(2), Sub(r) Assert.Equal(partner(0)(0), r("VertragspartnerNr")))
+        ' A row with an empty partner cell goes under a partner with an empty name.
+        Assert.Equal("", Scalar("SELECT NameZ1 FROM Vertragspartner WHERE VertragspartnerNr = " & elements(2)("VertragspartnerNr")))
         Assert.Equal(New DateTime(2009, 2, 12), elements(0)("Unterzeichnet_am"))
         Assert.Equal(DBNull.Value, elements(0)("Vertragsbeginn"))
         Assert.Contains("- Konto                    : 4711" & vbCrLf, elements(0)("Beschreibung"))
