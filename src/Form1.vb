@@ -53,8 +53,6 @@ Public Class Form1
         MsgBox("fertig")
     End Sub
     Private Sub Read_CSV(ByVal filename As String)
-        Dim linecontent As String
-        Dim content As String
         conn.sConnectionString = connstr
         ' Verify_CSV must run first, because the adapter reads the joined copy it writes and not
         ' the original file.
@@ -862,8 +860,6 @@ Public Class Form1
 
         Dim SQL As String = "SELECT * FROM ITK order by ID"
         Dim result = conn.SqlToTable(SQL, "ITK")
-        Dim dr1 As DataTable
-        dr1 = New DataTable
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
@@ -872,8 +868,6 @@ Public Class Form1
 
         Dim SQL As String = "SELECT * FROM Vertragsdatenbank"
         Dim result = conn.SqlToTable(SQL, "Vertragsdatenbank")
-        Dim dr1 As DataTable
-        dr1 = New DataTable
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
@@ -882,8 +876,6 @@ Public Class Form1
 
         Dim SQL As String = "SELECT * FROM ApplikationsListe"
         Dim result = conn.SqlToTable(SQL, "ApplikationsListe")
-        Dim dr1 As DataTable
-        dr1 = New DataTable
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
@@ -892,8 +884,6 @@ Public Class Form1
 
         Dim SQL As String = "SELECT * FROM MA"
         Dim result = conn.SqlToTable(SQL, "MA")
-        Dim dr1 As DataTable
-        dr1 = New DataTable
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
@@ -902,8 +892,6 @@ Public Class Form1
 
         Dim SQL As String = "SELECT * FROM sw_portfolio"
         Dim result = conn.SqlToTable(SQL, "sw_portfolio")
-        Dim dr1 As DataTable
-        dr1 = New DataTable
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
@@ -1001,7 +989,7 @@ Public Class Form1
 
         Dim founded As Boolean = True
         conn.sConnectionString = connstr
-        Dim dt As New DataTable
+        Dim dt As DataTable
         Dim appl As New clsApplikation
         appl.cpMainConnectionProvider = conn
         dt = appl.SelectAll
@@ -1386,8 +1374,6 @@ Public Class Form1
 
         Dim SQL As String = "SELECT * FROM ProdukteDaten"
         Dim result = conn.SqlToTable(SQL, "Produktedaten")
-        Dim dr1 As DataTable
-        dr1 = New DataTable
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
