@@ -401,12 +401,12 @@ Public Class Form1
     ''' </summary>
     Private Function Add_Applikation(ByVal applikation As String, ByVal parentid As Integer) As Integer
         Dim beschreibung As String = ""
-        Dim k As New clsMyKey_Tabelle
-        k.cpMainConnectionProvider = conn
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
         ' The key is reserved before the insert because the contact rows below already reference
         ' it, and they are written before the application row itself.
-        Dim key = k.get_dbkey("Applikation")
-        k.Dispose()
+        Dim key = keys.get_dbkey("Applikation")
+        keys.Dispose()
 
         Me.ap.iApplikationNr = CInt(key)
         Me.ap.sBezeichnung = applikation
@@ -530,9 +530,9 @@ Public Class Form1
 
         End Try
         Dim k As New clsApplikationKategorie
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("ApplikationKategorie")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("ApplikationKategorie")
 
         k.iApplikationKategorieNr = CInt(key)
         k.sBeschreibung = "Migriert"
@@ -546,7 +546,7 @@ Public Class Form1
         k.Insert()
         conn.CloseConnection(True)
         k.Dispose()
-        owgkey.Dispose()
+        keys.Dispose()
         Return key
     End Function
     ''' <summary>
@@ -577,9 +577,9 @@ Public Class Form1
 
         End Try
         Dim gg As New clsGremiumGruppierung
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("GremiumGruppierung")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("GremiumGruppierung")
 
         gg.iGremiumGruppierungNr = CInt(key)
         gg.iGremiumNr = 3
@@ -595,7 +595,7 @@ Public Class Form1
         gg.Insert()
         conn.CloseConnection(True)
         gg.Dispose()
-        owgkey.Dispose()
+        keys.Dispose()
         Return key
     End Function
     ''' <summary>
@@ -640,9 +640,9 @@ Public Class Form1
 
         End Try
         Dim gg As New clsGremiumGruppierung
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("GremiumGruppierung")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("GremiumGruppierung")
 
         gg.iGremiumGruppierungNr = CInt(key)
         gg.iGremiumNr = 4
@@ -669,7 +669,7 @@ Public Class Form1
         gg.Insert()
         conn.CloseConnection(True)
         gg.Dispose()
-        owgkey.Dispose()
+        keys.Dispose()
         Return key
     End Function
     ''' <summary>
@@ -699,9 +699,9 @@ Public Class Form1
 
         End Try
         Dim g As New clsGremiumBereich
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("GremiumBereich")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("GremiumBereich")
 
         g.iGremiumBereichNr = CInt(key)
         g.iGremiumGruppierungNr = 1
@@ -717,7 +717,7 @@ Public Class Form1
         g.Insert()
         conn.CloseConnection(True)
         g.Dispose()
-        owgkey.Dispose()
+        keys.Dispose()
         Return key
     End Function
     ''' <summary>
@@ -798,9 +798,9 @@ Public Class Form1
 
         End Try
         Dim p As New clsPerson
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("Person")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("Person")
 
         p.iPersonNr = CInt(key)
         p.iVertragspartnernr = 1
@@ -830,10 +830,10 @@ Public Class Form1
     End Function
     Private Sub Insert_Kontakt(ByVal appnr As Int32, ByVal kontaktnr As Integer, ByVal typ As Integer)
         Dim kontakt As New clsApplikationKontakt
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("ApplikationKontakt")
-        owgkey.Dispose()
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("ApplikationKontakt")
+        keys.Dispose()
         kontakt.iApplikationKontaktnr = CInt(key)
         kontakt.iApplikationnr = appnr
         kontakt.iKontakttypNr = typ
@@ -910,10 +910,10 @@ Public Class Form1
                 If dr("Aktiv") = 1 Then
                     conn.OpenConnection()
                     Dim p As New clsPerson
-                    Dim owgkey As New clsMyKey_Tabelle
-                    owgkey.cpMainConnectionProvider = conn
+                    Dim keys As New clsMyKey_Tabelle
+                    keys.cpMainConnectionProvider = conn
 
-                    Dim key = owgkey.get_dbkey("Person")
+                    Dim key = keys.get_dbkey("Person")
                     p.iPersonNr = CInt(key)
                     p.iVertragspartnernr = 1
                     p.sName = dr("Name").ToString()
@@ -1067,11 +1067,11 @@ Public Class Form1
     ''' </summary>
     Private Sub Insert_Gruppierung(ByVal Bezeichnung As String)
         Dim gr As New clsGremiumGruppierung
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("Gremiumgruppierung")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("Gremiumgruppierung")
 
-        owgkey.Dispose()
+        keys.Dispose()
         Gruppierungnr = key
         gr.cpMainConnectionProvider = conn
         gr.iGremiumGruppierungNr = CInt(key)
@@ -1095,11 +1095,11 @@ Public Class Form1
     ''' </summary>
     Private Sub Insert_Bereich(ByVal Bezeichnung As String)
         Dim gr As New clsGremiumBereich
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("Gremiumbereich")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("Gremiumbereich")
         bereichnr = key
-        owgkey.Dispose()
+        keys.Dispose()
         gr.cpMainConnectionProvider = conn
         gr.iGremiumBereichNr = CInt(key)
         gr.iGremiumGruppierungNr = Gruppierungnr
@@ -1128,10 +1128,10 @@ Public Class Form1
         If piperson = -1 Then Exit Sub
         Dim gp As New clsGremiumPerson
 
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("Gremiumperson")
-        owgkey.Dispose()
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("Gremiumperson")
+        keys.Dispose()
         gp.cpMainConnectionProvider = conn
         gp.iGreminPersonNr = CInt(key)
         gp.iGremiumBereichNr = bereichnr
@@ -1193,9 +1193,9 @@ Public Class Form1
 
         End Try
         Dim p As New clsPerson
-        Dim owgkey As New clsMyKey_Tabelle
-        owgkey.cpMainConnectionProvider = conn
-        Dim key = owgkey.get_dbkey("Person")
+        Dim keys As New clsMyKey_Tabelle
+        keys.cpMainConnectionProvider = conn
+        Dim key = keys.get_dbkey("Person")
 
         p.iPersonNr = CInt(key)
         p.iVertragspartnernr = 1
