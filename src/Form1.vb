@@ -856,42 +856,42 @@ Public Class Form1
     ''' the table loaded last. Each button therefore loads its own table right before using index 0.
     ''' </summary>
     Public Sub Get_IT_Koordinatoren()
-        Dim conn As New mdbConnectClass(Datafilename)
+        Dim mdb As New mdbConnectClass(Datafilename)
 
         Dim SQL As String = "SELECT * FROM ITK order by ID"
-        Dim result = conn.SqlToTable(SQL, "ITK")
+        Dim result = mdb.SqlToTable(SQL, "ITK")
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
     Public Sub Get_Vertragsdata_Data()
-        Dim conn As New mdbConnectClass(Datafilename)
+        Dim mdb As New mdbConnectClass(Datafilename)
 
         Dim SQL As String = "SELECT * FROM Vertragsdatenbank"
-        Dim result = conn.SqlToTable(SQL, "Vertragsdatenbank")
+        Dim result = mdb.SqlToTable(SQL, "Vertragsdatenbank")
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
     Public Sub Get_Appl_Data()
-        Dim conn As New mdbConnectClass(Datafilename)
+        Dim mdb As New mdbConnectClass(Datafilename)
 
         Dim SQL As String = "SELECT * FROM ApplikationsListe"
-        Dim result = conn.SqlToTable(SQL, "ApplikationsListe")
+        Dim result = mdb.SqlToTable(SQL, "ApplikationsListe")
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
     Public Sub Get_MA_Data()
-        Dim conn As New mdbConnectClass(Datafilename)
+        Dim mdb As New mdbConnectClass(Datafilename)
 
         Dim SQL As String = "SELECT * FROM MA"
-        Dim result = conn.SqlToTable(SQL, "MA")
+        Dim result = mdb.SqlToTable(SQL, "MA")
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
     Public Sub Get_swportfolio_Data()
-        Dim conn As New mdbConnectClass(Datafilename)
+        Dim mdb As New mdbConnectClass(Datafilename)
 
         Dim SQL As String = "SELECT * FROM sw_portfolio"
-        Dim result = conn.SqlToTable(SQL, "sw_portfolio")
+        Dim result = mdb.SqlToTable(SQL, "sw_portfolio")
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
@@ -1370,10 +1370,10 @@ Public Class Form1
 
     End Function
     Private Sub Get_Produkte_Data()
-        Dim conn As New mdbConnectClass(Datafilename)
+        Dim mdb As New mdbConnectClass(Datafilename)
 
         Dim SQL As String = "SELECT * FROM ProdukteDaten"
-        Dim result = conn.SqlToTable(SQL, "Produktedaten")
+        Dim result = mdb.SqlToTable(SQL, "Produktedaten")
         ds.Tables.Clear()
         ds.Tables.Add(result.DataTable.Copy)
     End Sub
