@@ -153,7 +153,7 @@ Public Class Form1
         ' the caller can link the contract element without reading the row back.
         Dim key = keys.get_dbkey("Vertragspartner")
         keys.Dispose()
-        Me.vp.iVertragspartnerNr = CInt(key)
+        Me.vp.iVertragspartnerNr = key
         Me.vp.sNameZ1 = Vertragspartnername
         Me.vp.sNameZ2 = ""
         Me.vp.sStrasse = ""
@@ -188,7 +188,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("Vertragselement")
         keys.Dispose()
-        Me.ve.iVertragselementnr = CInt(key)
+        Me.ve.iVertragselementnr = key
         Me.ve.iParentID = 0
         Me.ve.daVersionsdatum = SqlTypes.SqlDateTime.Null
         Me.ve.daVertragsbeginn = SqlTypes.SqlDateTime.Null
@@ -408,7 +408,7 @@ Public Class Form1
         Dim key = keys.get_dbkey("Applikation")
         keys.Dispose()
 
-        Me.ap.iApplikationNr = CInt(key)
+        Me.ap.iApplikationNr = key
         Me.ap.sBezeichnung = applikation
         Me.ap.sPrioWiederanlauf = dr("Geschaeftsrelevanz").ToString()
         Me.ap.iApplikationVerantwortungNr = Get_Verantwortung()
@@ -534,7 +534,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("ApplikationKategorie")
 
-        k.iApplikationKategorieNr = CInt(key)
+        k.iApplikationKategorieNr = key
         k.sBeschreibung = "Migriert"
         k.sBezeichnung = drakt("Applikatios-Kategorie").ToString()
         k.iMutierer = 1
@@ -581,7 +581,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("GremiumGruppierung")
 
-        gg.iGremiumGruppierungNr = CInt(key)
+        gg.iGremiumGruppierungNr = key
         gg.iGremiumNr = 3
         gg.iMutierer = 1
         gg.daErstellt_am = Now
@@ -644,7 +644,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("GremiumGruppierung")
 
-        gg.iGremiumGruppierungNr = CInt(key)
+        gg.iGremiumGruppierungNr = key
         gg.iGremiumNr = 4
         gg.iMutierer = 1
         gg.daErstellt_am = Now
@@ -703,7 +703,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("GremiumBereich")
 
-        g.iGremiumBereichNr = CInt(key)
+        g.iGremiumBereichNr = key
         g.iGremiumGruppierungNr = 1
         g.iMutierer = 1
         g.daErstellt_am = Now
@@ -802,7 +802,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("Person")
 
-        p.iPersonNr = CInt(key)
+        p.iPersonNr = key
         p.iVertragspartnernr = 1
         p.sName = name
         p.sVorname = vorname
@@ -834,7 +834,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("ApplikationKontakt")
         keys.Dispose()
-        kontakt.iApplikationKontaktnr = CInt(key)
+        kontakt.iApplikationKontaktnr = key
         kontakt.iApplikationnr = appnr
         kontakt.iKontakttypNr = typ
         kontakt.iPersonNr = kontaktnr
@@ -914,7 +914,7 @@ Public Class Form1
                     keys.cpMainConnectionProvider = conn
 
                     Dim key = keys.get_dbkey("Person")
-                    p.iPersonNr = CInt(key)
+                    p.iPersonNr = key
                     p.iVertragspartnernr = 1
                     p.sName = dr("Name").ToString()
                     p.sVorname = dr("Vorname").ToString()
@@ -1074,7 +1074,7 @@ Public Class Form1
         keys.Dispose()
         Gruppierungnr = key
         gr.cpMainConnectionProvider = conn
-        gr.iGremiumGruppierungNr = CInt(key)
+        gr.iGremiumGruppierungNr = key
         gr.iGremiumNr = 2
         gr.sGruppierungsbegriff = Bezeichnung
         gr.sBeschreibung = "Migriert"
@@ -1101,7 +1101,7 @@ Public Class Form1
         bereichnr = key
         keys.Dispose()
         gr.cpMainConnectionProvider = conn
-        gr.iGremiumBereichNr = CInt(key)
+        gr.iGremiumBereichNr = key
         gr.iGremiumGruppierungNr = Gruppierungnr
         gr.sBereich = Bezeichnung
         gr.sBeschreibung = "Migriert"
@@ -1133,7 +1133,7 @@ Public Class Form1
         Dim key = keys.get_dbkey("Gremiumperson")
         keys.Dispose()
         gp.cpMainConnectionProvider = conn
-        gp.iGreminPersonNr = CInt(key)
+        gp.iGreminPersonNr = key
         gp.iGremiumBereichNr = bereichnr
         gp.iPersonNr = piperson
         gp.iRolleNr = Rolle
@@ -1197,7 +1197,7 @@ Public Class Form1
         keys.cpMainConnectionProvider = conn
         Dim key = keys.get_dbkey("Person")
 
-        p.iPersonNr = CInt(key)
+        p.iPersonNr = key
         p.iVertragspartnernr = 1
         p.sName = vorname
         p.sVorname = name
