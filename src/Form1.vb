@@ -65,7 +65,7 @@ Public Class Form1
         conn.OpenConnection()
 
         ' For Each assigns the form field dr, not a local, and Insert_Vertragselement and
-        ' insert_beschreibung read the current row through that field.
+        ' Insert_Beschreibung read the current row through that field.
         For Each dr In ds.Tables(0).Rows
             ' Partners are matched by exact NameZ1, so a name repeated in the source reuses the
             ' partner created for its first row.
@@ -222,48 +222,48 @@ Public Class Form1
         End If
         Me.ve.iVertragspartnerNr = vertragspartnernr
         Me.ve.iVertragstypNr = 4
-        insert_beschreibung(beschreibung, "Leistungsart")
-        insert_beschreibung(beschreibung, "KST_Projektnummer")
-        insert_beschreibung(beschreibung, "Konto")
-        insert_beschreibung(beschreibung, "BP_NOVA")
-        insert_beschreibung(beschreibung, "BP_in_2008")
-        insert_beschreibung(beschreibung, "BP_in_2009")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2008")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2008_1")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2008_2")
-        insert_beschreibung(beschreibung, "Bemerkungen")
-        insert_beschreibung(beschreibung, "Bereits_in_2008_bezahlt")
-        insert_beschreibung(beschreibung, "Bemerkung")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2009")
-        insert_beschreibung(beschreibung, "Bemerkungen_1")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2010")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2011")
-        insert_beschreibung(beschreibung, "Zahlungsplan_2012")
+        Insert_Beschreibung(beschreibung, "Leistungsart")
+        Insert_Beschreibung(beschreibung, "KST_Projektnummer")
+        Insert_Beschreibung(beschreibung, "Konto")
+        Insert_Beschreibung(beschreibung, "BP_NOVA")
+        Insert_Beschreibung(beschreibung, "BP_in_2008")
+        Insert_Beschreibung(beschreibung, "BP_in_2009")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2008")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2008_1")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2008_2")
+        Insert_Beschreibung(beschreibung, "Bemerkungen")
+        Insert_Beschreibung(beschreibung, "Bereits_in_2008_bezahlt")
+        Insert_Beschreibung(beschreibung, "Bemerkung")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2009")
+        Insert_Beschreibung(beschreibung, "Bemerkungen_1")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2010")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2011")
+        Insert_Beschreibung(beschreibung, "Zahlungsplan_2012")
         ' A value that IsDate accepts is stored as a date and left out of the description.
         ' Otherwise the field keeps SqlDateTime.Null from above and the raw text goes into the
         ' description.
         If IsDate(dr("Vertragsdatum")) Then
             Me.ve.daUnterzeichnet_am = CDate(dr("Vertragsdatum"))
         Else
-            insert_beschreibung(beschreibung, "Vertragsdatum")
+            Insert_Beschreibung(beschreibung, "Vertragsdatum")
         End If
         If IsDate(dr("Vertragsbeginn")) Then
             Me.ve.daVertragsbeginn = CDate(dr("Vertragsbeginn"))
         Else
-            insert_beschreibung(beschreibung, "Vertragsbeginn")
+            Insert_Beschreibung(beschreibung, "Vertragsbeginn")
         End If
         If IsDate(dr("Vertragsende")) Then
             Me.ve.daVertragsablauf = CDate(dr("Vertragsende"))
         Else
-            insert_beschreibung(beschreibung, "Vertragsende")
+            Insert_Beschreibung(beschreibung, "Vertragsende")
         End If
-        insert_beschreibung(beschreibung, "Vertragsende_Jahr")
-        insert_beschreibung(beschreibung, "Kuendigungsfrist")
-        insert_beschreibung(beschreibung, "Kuendigungstermin")
-        insert_beschreibung(beschreibung, "Erinnerungsfunktion")
-        insert_beschreibung(beschreibung, "FRAGEN _Bemerkungen")
-        insert_beschreibung(beschreibung, "Erfassungsdatum_Aenderungsdatum")
-        insert_beschreibung(beschreibung, "Ansprechpersonen_QUAVAREL")
+        Insert_Beschreibung(beschreibung, "Vertragsende_Jahr")
+        Insert_Beschreibung(beschreibung, "Kuendigungsfrist")
+        Insert_Beschreibung(beschreibung, "Kuendigungstermin")
+        Insert_Beschreibung(beschreibung, "Erinnerungsfunktion")
+        Insert_Beschreibung(beschreibung, "FRAGEN _Bemerkungen")
+        Insert_Beschreibung(beschreibung, "Erfassungsdatum_Aenderungsdatum")
+        Insert_Beschreibung(beschreibung, "Ansprechpersonen_QUAVAREL")
         ' Only a Status of "INAKTIV", in any letter case, deactivates the element; an empty or any
         ' other status keeps it active.
         If dr("Status") IsNot DBNull.Value Then
@@ -287,7 +287,7 @@ Public Class Form1
     ''' 20 spaces, giving "- Konto                    : 123". A DBNull value yields the label with
     ''' nothing after the colon. The column must exist in the table behind dr.
     ''' </summary>
-    Private Sub insert_beschreibung(ByRef beschreibung As String, ByVal columnname As String)
+    Private Sub Insert_Beschreibung(ByRef beschreibung As String, ByVal columnname As String)
         Dim beschriftung As String = columnname
         Do While Len(beschriftung) < 25
             beschriftung = beschriftung & " "
@@ -440,8 +440,7 @@ Public Class Form1
             Dim piperson = Get_Kontakt(dr("Fachunterstuetzung"))
             Insert_Kontakt(key, piperson, 3)
         End If
-        ' Insert_Beschreibung is the same method as insert_beschreibung, since VB names are not
-        ' case-sensitive. It reads the row in dr, which Load_Appl sets to drakt.
+        ' Insert_Beschreibung reads the row in dr, which Load_Appl sets to drakt.
         Insert_Beschreibung(beschreibung, "Modul")
         Insert_Beschreibung(beschreibung, "Avaloq-Umsystem")
         Insert_Beschreibung(beschreibung, "Appl-Migra-tions-Typ")
@@ -975,7 +974,7 @@ Public Class Form1
         If OpenFileDialog1.FileName <> "" Then
 
             Datafilename = OpenFileDialog1.FileName
-            label2.Text = Datafilename
+            Label2.Text = Datafilename
         End if
     End Sub
 

@@ -1,4 +1,4 @@
-Imports MigrVDB.Quavarel.VV.DB
+Imports MigrVDB.QUAVAREL.VV.DB
 Namespace QUAVAREL.VV.DB
 ''' <summary>
 ''' Adds no members and behaves exactly as clsKey_tabelle.
